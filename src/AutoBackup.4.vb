@@ -179,9 +179,9 @@ Partial Public Class AutoBackup
                     Else
                         BackupDir = Settings_Dir(0) & "\"
                     End If
-                    Call OrdnerCopy(Backup_Dir.Item(list), (BackupDir & BackupName), CB_update_only.Checked = False)
+                    Call OrdnerCopy(Backup_Dir.Item(CLB_Backup.CheckedIndices.Item(list)), (BackupDir & BackupName), CB_update_only.Checked = False)
                 Catch ex As Exception
-                    FehlerArray1.Add(BackupName & " - " & Backup_Dir.Item(list) & " - " & ex.Message)
+                    FehlerArray1.Add(BackupName & " - " & Backup_Dir.Item(CLB_Backup.CheckedIndices.Item(list)) & " - " & ex.Message)
                     Fehler = True
                     CopyError = True
                 End Try
@@ -194,10 +194,10 @@ Partial Public Class AutoBackup
                         Else
                             BackupDir = Settings_Dir(1) & "\"
                         End If
-                        Call OrdnerCopy(Backup_Dir.Item(list), (BackupDir & BackupName), CB_update_only.Checked = False)
+                        Call OrdnerCopy(Backup_Dir.Item(CLB_Backup.CheckedIndices.Item(list)), (BackupDir & BackupName), CB_update_only.Checked = False)
 
                     Catch ex As Exception
-                        FehlerArray1.Add(BackupName & " - Zusatz Backup - " & Backup_Dir.Item(list) & " - " & ex.Message)
+                        FehlerArray1.Add(BackupName & " - Zusatz Backup - " & Backup_Dir.Item(CLB_Backup.CheckedIndices.Item(list)) & " - " & ex.Message)
                         Fehler = True
                         CopyError = True
                     End Try

@@ -242,6 +242,10 @@ Partial Public Class AutoBackup
         TrayIcon.Icon = My.Resources.AB_blau
     End Sub
 
+    Private Sub AutoBackupKopierenAbbrechenToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AutoBackupKopierenAbbrechenToolStripMenuItem.Click
+        My.Forms.CopyBox.KopierenAbbrechen = True
+    End Sub
+
     Private Sub BeendenToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BeendenToolStripMenuItem.Click
         Close()
     End Sub
