@@ -81,17 +81,6 @@ Public Class TestProgram
         Loop
     End Sub
 
-    ''' <summary>Runs an action once, at the first pumped moment that the condition holds.</summary>
-    Public Shared Sub WhenTrue(ByVal condition As Func(Of Boolean), ByVal action As Action)
-        Dim watch As New Windows.Forms.Timer With {.Interval = 1}
-        AddHandler watch.Tick, Sub()
-                                   If Not condition() Then Return
-                                   watch.Stop()
-                                   action()
-                               End Sub
-        watch.Start()
-    End Sub
-
     ''' <summary>A folder made for a test, with the files named, each holding its own name.</summary>
     Public Shared Function Folder(ByVal name As String, ParamArray files As String()) As String
         Dim full As String = Path.Combine(Path.GetTempPath(), "autobackup-tests", name)
