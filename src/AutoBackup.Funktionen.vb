@@ -307,7 +307,8 @@ Partial Public Class AutoBackup
         End With
         If FoBr.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' On cancel Verzeichnis keeps its previous value.
-            Verzeichnis = FoBr.SelectedPath
+            ' The program's paths use backslashes, which a dialog off Windows does not give.
+            Verzeichnis = FoBr.SelectedPath.Replace(Path.DirectorySeparatorChar, "\"c)
         End If
         FoBr.Dispose()
     End Sub

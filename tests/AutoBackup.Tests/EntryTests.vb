@@ -16,6 +16,19 @@ Public Class EntryTests
     End Sub
 
     <Fact>
+    Public Sub PickedSourceFolderFillsTheFolderAndTheName()
+        TestProgram.Reset()
+        TestProgram.FolderAnswer = TestProgram.Folder("Daten/Fotos")
+        TestProgram.Run(Sub()
+                            Dim main = TestProgram.Start()
+                            main.TabControl.SelectedIndex = 1
+                            main.BTN_search_backup_dir.PerformClick()
+                            Assert.Equal(TestProgram.Typed(TestProgram.FolderAnswer), main.TB_backup_dir_name.Text)
+                            Assert.Equal("Fotos", main.TB_backup_name.Text)
+                        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CheckRefusesInvalidEntries()
         TestProgram.Reset()
         Dim quelle = TestProgram.Folder("Daten/Fotos")

@@ -35,10 +35,18 @@ Public Class TestProgram
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
+    ''' <summary>The folder that the next folder dialog answers with, as the dialog gives it here.</summary>
+    Public Shared FolderAnswer As String
+
     Private Shared Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
         For Each box As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If box.GetType().Name <> "MessageBoxForm" Then Continue For
             Dim fields As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+            If TypeOf box.GetType().GetField("owner", fields)?.GetValue(box) Is FolderBrowserDialog Then
+                Dim dialog = box.GetType().GetField("owner", fields).GetValue(box)
+                GetType(FolderBrowserDialog).GetField("selectedPath", fields).SetValue(dialog, FolderAnswer)
+                box.DialogResult = DialogResult.OK
+            End If
+            If box.GetType().Name <> "MessageBoxForm" Then Continue For
             Messages.Add(box.Text & ": " & CStr(box.GetType().GetField("msgbox_text", fields).GetValue(box)))
             Dim buttons = CType(box.GetType().GetField("msgbox_buttons", fields).GetValue(box), MessageBoxButtons)
             If buttons = MessageBoxButtons.YesNo Then
