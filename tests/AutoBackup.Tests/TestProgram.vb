@@ -1,5 +1,5 @@
 ' Test helper: starts the program's main form on a UI thread of its own, as the program's start
-' does, and answers its message boxes, keeping their texts.
+' does, and answers its message boxes (Yes to a question), keeping their texts.
 Imports System.Reflection
 Imports System.Threading
 
@@ -7,8 +7,6 @@ Imports System.Threading
 
 Public Class TestProgram
     Public Shared ReadOnly Messages As New List(Of String)
-    ''' <summary>Answers for the next Yes/No boxes, in order; a box with none left gets Yes.</summary>
-    Public Shared ReadOnly Answers As New Queue(Of DialogResult)
     Public Shared ReadOnly Dir As String = Path.GetDirectoryName(GetType(Global.AutoBackup.AutoBackup).Assembly.Location)
 
     ''' <summary>Runs a test's steps on a new UI thread and hands on what it throws.</summary>
@@ -49,11 +47,7 @@ Public Class TestProgram
             If box.GetType().Name <> "MessageBoxForm" Then Continue For
             Messages.Add(box.Text & ": " & CStr(box.GetType().GetField("msgbox_text", fields).GetValue(box)))
             Dim buttons = CType(box.GetType().GetField("msgbox_buttons", fields).GetValue(box), MessageBoxButtons)
-            If buttons = MessageBoxButtons.YesNo Then
-                box.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.Yes)
-            Else
-                box.DialogResult = DialogResult.OK
-            End If
+            box.DialogResult = If(buttons = MessageBoxButtons.YesNo, DialogResult.Yes, DialogResult.OK)
         Next
     End Sub
 
@@ -131,6 +125,5 @@ Public Class TestProgram
         Next
         If Directory.Exists(Path.Combine(Path.GetTempPath(), "autobackup-tests")) Then Directory.Delete(Path.Combine(Path.GetTempPath(), "autobackup-tests"), True)
         Messages.Clear()
-        Answers.Clear()
     End Sub
 End Class
