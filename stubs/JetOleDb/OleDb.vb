@@ -50,10 +50,9 @@ Namespace System.Data.OleDb
         End Sub
 
         ''' <summary>Jet binds ? placeholders by their order, so the name is not used.</summary>
-        Public Function AddWithValue(ByVal parameterName As String, ByVal value As Object) As Object
+        Public Sub AddWithValue(ByVal parameterName As String, ByVal value As Object)
             Values.Add(value)
-            Return value
-        End Function
+        End Sub
     End Class
 
     Public Class OleDbCommand
