@@ -5,15 +5,21 @@ Public Class BackupTests
         Return Global.AutoBackup.My.MyProject.Forms.CopyBox
     End Function
 
+    ''' <summary>Starts the program with the target saved and the entries Eins (A\a.txt) and Zwei (B\b.txt).</summary>
+    Private Shared Function StartWithTwoEntries(ByVal ziel As String) As Global.AutoBackup.AutoBackup
+        Dim main = TestProgram.Start()
+        TestProgram.SaveSettings(main, ziel)
+        TestProgram.AddEntry(main, "Eins", TestProgram.Folder("A", "a.txt"))
+        TestProgram.AddEntry(main, "Zwei", TestProgram.Folder("B", "b.txt"))
+        Return main
+    End Function
+
     <Fact>
     Public Sub OnlyTheCheckedSecondEntryIsCopiedFromItsOwnFolder()
         TestProgram.Reset()
         Dim ziel = TestProgram.Folder("Ziel")
         TestProgram.Run(Sub()
-                            Dim main = TestProgram.Start()
-                            TestProgram.SaveSettings(main, ziel)
-                            TestProgram.AddEntry(main, "Eins", TestProgram.Folder("A", "a.txt"))
-                            TestProgram.AddEntry(main, "Zwei", TestProgram.Folder("B", "b.txt"))
+                            Dim main = StartWithTwoEntries(ziel)
                             main.CLB_Backup.SetItemChecked(1, True)
                             main.BTN_backup.PerformClick()
                         End Sub)
@@ -104,10 +110,7 @@ Public Class BackupTests
         TestProgram.Reset()
         Dim ziel = TestProgram.Folder("Ziel")
         TestProgram.Run(Sub()
-                            Dim main = TestProgram.Start()
-                            TestProgram.SaveSettings(main, ziel)
-                            TestProgram.AddEntry(main, "Eins", TestProgram.Folder("A", "a.txt"))
-                            TestProgram.AddEntry(main, "Zwei", TestProgram.Folder("B", "b.txt"))
+                            Dim main = StartWithTwoEntries(ziel)
                             AddHandler CopyBox.LBLDateienkopiert.TextChanged,
                                 Sub(label, e) If CType(label, Label).Text = "1 Dateien kopiert" Then main.AutoBackupKopierenAbbrechenToolStripMenuItem.PerformClick()
                             main.BTN_backup.PerformClick()
