@@ -203,6 +203,9 @@ Partial Public Class AutoBackup
                     End Try
                 End If
 
+                If CopyError = False Then
+                    Backup_Date.Item(CLB_Backup.CheckedIndices.Item(list)) = Date.Now.Date 'aktuelles Datum in Backup Date schreiben
+                End If
             End If
 
             PBWertAnzahl = PBWertAnzahl + AddwertAnzahl
@@ -211,10 +214,6 @@ Partial Public Class AutoBackup
             End If
             Application.DoEvents()
             Call FehlerAuswertung() 'Ergebnisse für Statistik aufnehmen
-
-            If CopyError = False Then
-                Backup_Date.Item(CLB_Backup.CheckedIndices.Item(list)) = Date.Now.Date 'aktuelles Datum in Backup Date schreiben
-            End If
 
             If CopyBox.KopierenAbbrechen = True Then
                 Exit For

@@ -15,7 +15,7 @@ Partial Public Class AutoBackup
                         " where backupname = ?"
                 DBcmd.Parameters.Clear()
                 DBcmd.Parameters.AddWithValue("@lastbackup", CStr(CDate(Backup_Date(CLB_Backup.CheckedIndices(i)))))
-                DBcmd.Parameters.AddWithValue("@backupname", If(Backup_Name(CLB_Backup.CheckedIndices(i)), ""))
+                DBcmd.Parameters.AddWithValue("@backupname", If(Backup_Name(CLB_Backup.CheckedIndices(i)), "").Replace("'", "##39##"))
                 update = DBcmd.ExecuteNonQuery
                 DBcmd.Parameters.Clear()
             Next

@@ -37,7 +37,7 @@ Public Class BackupTests
         Dim programm = Path.Combine(TestProgram.Folder("Programme"), "start.sh")
         File.WriteAllText(programm, "#!/bin/sh" & vbLf & "touch " & marke & vbLf)
         Process.Start("chmod", "+x " & programm).WaitForExit()
-        Dim neuer = Path.Combine(TestProgram.Folder(Path.Combine("Ziel1", Heute, "Fällig"), "d.txt"), "d.txt")
+        Dim neuer = Path.Combine(TestProgram.Folder(Path.Combine("Ziel1", Heute, "Peter's"), "d.txt"), "d.txt")
         File.WriteAllText(neuer, "neuer")
         File.SetLastWriteTime(neuer, Date.Now.AddDays(1))
         TestProgram.Run(Sub()
@@ -50,11 +50,11 @@ Public Class BackupTests
                                                                       main.TB_prog_name.Text = programm
                                                                       main.BTN_prog_add.PerformClick()
                                                                   End Sub)
-                            TestProgram.AddEntry(main, "Fällig", TestProgram.Folder("Quelle", "d.txt", "sub/s.txt"))
+                            TestProgram.AddEntry(main, "Peter's", TestProgram.Folder("Quelle", "d.txt", "sub/s.txt"))
                             TestProgram.AddEntry(main, "Fehlt", fehlt)
                             TestProgram.AddEntry(main, "Später", TestProgram.Folder("Später", "n.txt"), "5")
                             main.CLB_Backup.SelectedIndex = 2
-                            main.TB_backup_last_backup.Text = CStr(Date.Today)
+                            main.TB_backup_last_backup.Text = CStr(Date.Today.AddDays(-1))
                             Assert.True(TestProgram.PumpUntil(Function() main.BTN_check.BackColor = Color.OrangeRed))
                             main.BTN_check.PerformClick()
                             Directory.Delete(fehlt)
@@ -65,6 +65,8 @@ Public Class BackupTests
                             Assert.Equal(CStr(Date.Today), main.TB_backup_last_backup.Text)
                             main.CLB_Backup.SelectedIndex = 1
                             Assert.Equal(CStr(CDate("01.01.2010")), main.TB_backup_last_backup.Text)
+                            main.CLB_Backup.SelectedIndex = 2
+                            Assert.Equal(CStr(Date.Today.AddDays(-1)), main.TB_backup_last_backup.Text)
                             CopyBox.CBfehlerLog.Checked = True
                             Assert.True(CopyBox.Height > 228)
                             CopyBox.BTNLogDatei.PerformClick()
@@ -75,8 +77,8 @@ Public Class BackupTests
                             Assert.True(main.IsDisposed)
                         End Sub)
         Assert.Equal("neuer", File.ReadAllText(neuer))
-        Assert.True(File.Exists(Path.Combine(ziel1, Heute, "Fällig", "sub", "s.txt")))
-        Assert.Equal("d.txt", File.ReadAllText(Path.Combine(ziel2, "Fällig", "d.txt")))
+        Assert.True(File.Exists(Path.Combine(ziel1, Heute, "Peter's", "sub", "s.txt")))
+        Assert.Equal("d.txt", File.ReadAllText(Path.Combine(ziel2, "Peter's", "d.txt")))
         Assert.False(Directory.Exists(Path.Combine(ziel1, Heute, "Später")))
         Assert.True(File.Exists(marke))
     End Sub
