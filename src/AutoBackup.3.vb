@@ -332,7 +332,7 @@ Partial Public Class AutoBackup
                   reader.Read()
                   TB_backup_name.Text = reader("backupname").ToString.Replace("##39##", "'")
                   TB_backup_dir_name.Text = reader("backupdir").ToString.Replace("##39##", "'")
-                  TB_backup_last_backup.Text = reader("lastbackup")
+                  TB_backup_last_backup.Text = "" & reader("lastbackup")
                   TB_backup_days.Text = reader("days")
                   reader.Close()
 
@@ -343,8 +343,8 @@ Partial Public Class AutoBackup
 
                con.Close()
 
-               ' An empty last-backup date is replaced by a fixed old date, so CDate succeeds and
-               ' the next backup comes out as today.
+               ' An empty or missing last-backup date is replaced by a fixed old date, so CDate
+               ' succeeds and the next backup comes out as today.
                If TB_backup_last_backup.Text = Nothing Then
                   TB_backup_last_backup.Text = ("01.01.2000")
                End If
@@ -500,7 +500,8 @@ Partial Public Class AutoBackup
 
          Backup_Name.Add(reader("backupname").ToString.Replace("##39##", "'"))
          Backup_Dir.Add(reader("backupdir").ToString.Replace("##39##", "'"))
-         Backup_Date.Add(reader("lastbackup"))
+         ' A missing last-backup date counts as the same old date that picking the entry shows.
+         Backup_Date.Add(If(IsDBNull(reader("lastbackup")), CDate("01.01.2000"), reader("lastbackup")))
          Backup_Day.Add(reader("days"))
       Loop
 
@@ -582,7 +583,11 @@ Partial Public Class AutoBackup
 
       'prüfen ob eine alte Datenbank vorhanden ist und sie löschen
       If File.Exists(Datenbankpath & DatenbankName) = True Then
-         File.Delete(Datenbankpath & DatenbankName)
+         ' A locked file stays, and the check below reports it.
+         Try
+            File.Delete(Datenbankpath & DatenbankName)
+         Catch
+         End Try
       End If
 
       If File.Exists(Datenbankpath & DatenbankName) = False Then

@@ -404,7 +404,7 @@ Partial Public Class AutoBackup
                         Dim WebVersion As String
                         WebVersion = My.Computer.FileSystem.ReadAllText(Datenbankpath & "version.txt")
                         'Tool_Version in Vergleich mit Web Version bringen
-                        If Toolversion.Remove(0, 2) < WebVersion.Remove(0, 2) Then
+                        If New Version(Toolversion.Remove(0, 2)) < New Version(WebVersion.Remove(0, 2)) Then
                             If MsgBox("Achtung Ihre Version von " & My.Application.Info.ProductName & " ist veraltet!" & _
                                       vbCrLf & " " & vbCrLf & _
                                                "Aktuelle Version: " & WebVersion & vbCrLf & _

@@ -84,13 +84,15 @@ Partial Public Class AutoBackup
             Exit Sub
         End If
 
-        ' The interval is raised to at least 1 day and a future last-backup date is cut back to
-        ' today before saving.
+        ' The interval is raised to at least 1 day, an empty last-backup date becomes the fixed old
+        ' date that picking the entry shows, and a future one is cut back to today before saving.
         If Val(TB_backup_days.Text) < 1 Then
             TB_backup_days.Text = 1
         End If
 
-        If CDate(TB_backup_last_backup.Text) > DateTime.Now.Date Then
+        If TB_backup_last_backup.Text = Nothing Then
+            TB_backup_last_backup.Text = ("01.01.2000")
+        ElseIf CDate(TB_backup_last_backup.Text) > DateTime.Now.Date Then
             TB_backup_last_backup.Text = DateTime.Now.Date
         End If
 
@@ -158,7 +160,7 @@ Partial Public Class AutoBackup
             MsgBox("Bitte einen Datensatz auswählen")
             Exit Sub
         End If
-        If MsgBox("Wollen Sie den ausgewählten Datensatz wirklich löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question) = MsgBoxResult.No Then
+        If MsgBox("Wollen Sie den ausgewählten Datensatz wirklich löschen?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
             Exit Sub
         End If
         Try
@@ -235,9 +237,10 @@ Partial Public Class AutoBackup
                     If Backup_Name(i).ToLower = TB_backup_name.Text.ToLower Then
                         Exist_Name = True
                     End If
-                    ' The match is a substring test on lowercase paths, so entering C:\Daten is
-                    ' reported as in use when an entry for C:\Daten\Fotos already exists.
-                    If Backup_Dir(i).tolower.contains(TB_backup_dir_name.Text.ToLower) Then
+                    ' The match is a substring test on lowercase paths ending in a backslash, so
+                    ' entering C:\Daten is reported as in use when an entry for C:\Daten\Fotos
+                    ' already exists, and C:\Daten\Foto is not.
+                    If (Backup_Dir(i).tolower & "\").contains(TB_backup_dir_name.Text.ToLower.TrimEnd("\"c) & "\") Then
                         Exist_Dir = True
                     End If
                 Next

@@ -15,11 +15,14 @@ Public Class BackupTests
     End Function
 
     <Fact>
-    Public Sub OnlyTheCheckedSecondEntryIsCopiedFromItsOwnFolder()
+    Public Sub OnlyTheCheckedSecondEntryIsCopiedFromItsOwnFolderAlsoWithoutALastBackupDate()
         TestProgram.Reset()
         Dim ziel = TestProgram.Folder("Ziel")
+        TestProgram.Run(Sub() StartWithTwoEntries(ziel).Close())
+        TestProgram.Sql("update backups set lastbackup = null where backupname = 'Zwei'")
         TestProgram.Run(Sub()
-                            Dim main = StartWithTwoEntries(ziel)
+                            Dim main = TestProgram.Start()
+                            main.TabControl.SelectedIndex = 1
                             main.CLB_Backup.SetItemChecked(1, True)
                             main.BTN_backup.PerformClick()
                         End Sub)

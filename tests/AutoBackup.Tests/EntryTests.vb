@@ -93,6 +93,17 @@ Public Class EntryTests
                             Assert.Equal({"Neu"}, main.CLB_Backup.Items.Cast(Of String))
                             main.CLB_Backup.SelectedIndex = 0
                             Assert.Equal(CStr(Date.Today.AddDays(3)), main.TB_backup_next.Text)
+                            ' An emptied last-backup date is saved as the old date, so the entry is due.
+                            main.TB_backup_last_backup.Text = ""
+                            Assert.True(TestProgram.PumpUntil(Function() main.BTN_check.BackColor = Color.OrangeRed))
+                            main.BTN_check.PerformClick()
+                            main.CLB_Backup.SelectedIndex = 0
+                            Assert.Equal(CStr(CDate("01.01.2000")), main.TB_backup_last_backup.Text)
+                            ' A date missing in the database shows the same way.
+                            main.BTN_Clear.PerformClick()
+                            TestProgram.Sql("update backups set lastbackup = null")
+                            main.CLB_Backup.SelectedIndex = 0
+                            Assert.Equal({"01.01.2000", "3", CStr(Date.Today)}, {main.TB_backup_last_backup.Text, main.TB_backup_days.Text, main.TB_backup_next.Text})
                         End Sub)
     End Sub
 

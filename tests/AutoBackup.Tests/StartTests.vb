@@ -6,6 +6,21 @@ Public Class StartTests
     Public Sub FirstStartCreatesTheDatabaseAndTheNextStartListsItsEntries()
         TestProgram.Reset()
         Dim quelle = TestProgram.Folder("Quelle")
+        ' A broken database that can't be removed (here: made immutable) is reported, and the
+        ' program runs on without it.
+        Dim broken = Path.Combine(TestProgram.Dir, "AutoBackupDB.mdb")
+        File.WriteAllText(broken, "kaputt")
+        Process.Start("chattr", "+i " & broken).WaitForExit()
+        Try
+            TestProgram.Run(Sub()
+                                Dim main = TestProgram.Start()
+                                Assert.Contains(TestProgram.Messages, Function(m) m.Contains("Die beschädigte Datenbank konnte nicht entfernt werden!"))
+                                Assert.False(main.TabControl.Enabled)
+                                main.Close()
+                            End Sub)
+        Finally
+            Process.Start("chattr", "-i " & broken).WaitForExit()
+        End Try
         TestProgram.Run(Sub()
                             Dim main = TestProgram.Start()
                             Assert.Contains(TestProgram.Messages, Function(m) m.Contains("Soll die Datenbank jetzt neu erstellt werden"))

@@ -118,6 +118,15 @@ Public Class TestProgram
         Pump(200)
     End Sub
 
+    ''' <summary>Changes the program's database from outside, as another program would.</summary>
+    Public Shared Sub Sql(ByVal statement As String)
+        Using db As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(Dir, "AutoBackupDB.mdb")), command = db.CreateCommand()
+            db.Open()
+            command.CommandText = statement
+            command.ExecuteNonQuery()
+        End Using
+    End Sub
+
     ''' <summary>Removes what an earlier test left beside the program: database, logs and update files.</summary>
     Public Shared Sub Reset()
         For Each name As String In {"AutoBackupDB.mdb", "Log.txt", "Update.done", "update.bat", "AutoBackup-update.exe", "version.txt"}
