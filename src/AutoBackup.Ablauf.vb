@@ -395,7 +395,7 @@ Partial Public Class AutoBackup
 
         Try
             If (CB_auto_update.Checked = True And UpdateDone = False) Or UpdateManual = True Then
-                Dim Tagesdifferenz As String
+                Dim Tagesdifferenz As Long
                 Dim Now_Today As Date
                 Now_Today = Date.Today
                 Tagesdifferenz = DateDiff("d", CType(Last_Auto_Update, DateTime), Now_Today)

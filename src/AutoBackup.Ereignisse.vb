@@ -35,7 +35,7 @@ Partial Public Class AutoBackup
          ' 60, or text Val reads as 0, fall back to 11.
          StartTimer = Val(TB_sec.Text) + 1
       Else
-         StartTimer = "11"
+         StartTimer = 11
       End If
 
       'prüfen ob noch eine Setup Datei vorhanden ist 
@@ -151,7 +151,7 @@ Partial Public Class AutoBackup
 
          ' The name defaults to the last non-empty path segment. For example, "D:\Daten\Fotos\"
          ' splits with an empty last element, which is skipped, giving "Fotos".
-         Dim DirQuelle As String() = TB_backup_dir_name.Text.ToString.Split("\"c)
+         Dim DirQuelle As String() = TB_backup_dir_name.Text.Split("\"c)
 
          For VerzStufe As Int32 = DirQuelle.Count - 1 To 0 Step -1
             If DirQuelle(VerzStufe) <> Nothing Then
@@ -699,7 +699,7 @@ Partial Public Class AutoBackup
          ' Errors while listing subdirectories are not recorded, and that branch is left out of
          ' the total.
          For Each Unterverzeichnis As DirectoryInfo In Verzeichnis.GetDirectories()
-            DateiInfoAuswerten(Unterverzeichnis.FullName.ToString)
+            DateiInfoAuswerten(Unterverzeichnis.FullName)
          Next
       Catch ex As Exception
 

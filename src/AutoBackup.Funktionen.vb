@@ -292,7 +292,7 @@ Partial Public Class AutoBackup
 
         If OpD.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' On cancel Path keeps its previous value.
-            Path = OpD.FileName.ToString
+            Path = OpD.FileName
         End If
 
     End Sub
@@ -357,7 +357,7 @@ Partial Public Class AutoBackup
             For Each Datei In sourcedir.GetFiles
 
                 'Hier wird die Datei angegeben, die aktuell kopiert wird. -> GUI
-                Dateiname = Datei.Name.ToString
+                Dateiname = Datei.Name
                 'Hier wird die Potenzielle kopier Groeße -> GUI gesammelt.
                 DateiByte = Datei.Length
 
@@ -371,11 +371,11 @@ Partial Public Class AutoBackup
                 'überprüfen ob eine Datei im Ziel mit dem selben Namen existiert
                 'und deren Attribute auf Normal setzen (z.B. ReadOnly entfernen)
                 Try
-                    If File.Exists(Ziel & "\" & Datei.Name.ToString) = True Then
+                    If File.Exists(Ziel & "\" & Datei.Name) = True Then
                         ' A read-only target would make File.Copy with overwrite fail, so
                         ' attributes are reset first. If that fails, the error is logged and the
                         ' copy is still tried below.
-                        File.SetAttributes(Ziel & "\" & Datei.Name.ToString, FileAttributes.Normal)
+                        File.SetAttributes(Ziel & "\" & Datei.Name, FileAttributes.Normal)
                     End If
                 Catch
                     Fehler = True
@@ -391,27 +391,27 @@ Partial Public Class AutoBackup
                     ' is newer, with overwrite forced to True whatever Ueberschreiben says. Stats
                     ' runs even for skipped files, so progress counts them too.
                     If CB_update_only.Checked = True Then
-                        If File.Exists(Ziel & "\" & Datei.Name.ToString) = True Then
+                        If File.Exists(Ziel & "\" & Datei.Name) = True Then
                             'Kopieren falls das letzte Änderungsdatum der Quelldatei neuer als das Letzte der Zieldatei ist.
-                            If Datei.LastWriteTime > File.GetLastWriteTime(Ziel & "\" & Datei.Name.ToString) Then
-                                File.Copy(Datei.FullName.ToString, Ziel & "\" & Datei.Name.ToString, True)
+                            If Datei.LastWriteTime > File.GetLastWriteTime(Ziel & "\" & Datei.Name) Then
+                                File.Copy(Datei.FullName, Ziel & "\" & Datei.Name, True)
                             End If
 
                             'hier wird die sub aufgerufen, um die Progressbar zu aktualisieren
                             Stats()
                         Else
                             'kopieren, wenn die datei im ziel nicht existiert
-                            File.Copy(Datei.FullName.ToString, Ziel & "\" & Datei.Name.ToString, Ueberschreiben)
+                            File.Copy(Datei.FullName, Ziel & "\" & Datei.Name, Ueberschreiben)
 
                             ' ProgressBar aktualisieren aufrufen.
                             Stats()
                         End If
                     Else
                         ' kopieren, wenn die Datei im Ziel nicht existiert oder überschrieben werden soll
-                        If Not File.Exists(Ziel & "\" & Datei.Name.ToString) Or Ueberschreiben Then
+                        If Not File.Exists(Ziel & "\" & Datei.Name) Or Ueberschreiben Then
                             ' An existing target with Ueberschreiben False is skipped without
                             ' calling Stats, unlike update-only mode.
-                            File.Copy(Datei.FullName.ToString, Ziel & "\" & Datei.Name.ToString, Ueberschreiben)
+                            File.Copy(Datei.FullName, Ziel & "\" & Datei.Name, Ueberschreiben)
                             Stats()
                         End If
                     End If
@@ -439,7 +439,7 @@ Partial Public Class AutoBackup
             For Each currentdir In sourcedir.GetDirectories
                 ' Each recursion builds the same subfolder under Ziel. Errors inside a subfolder
                 ' are caught in that call, so sibling folders are still copied.
-                OrdnerCopy(currentdir.FullName.ToString, Ziel & "\" & currentdir.Name.ToString, Ueberschreiben)
+                OrdnerCopy(currentdir.FullName, Ziel & "\" & currentdir.Name, Ueberschreiben)
             Next
         Catch ex As Exception
             Fehler = True

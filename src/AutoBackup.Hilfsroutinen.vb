@@ -14,7 +14,7 @@ Partial Public Class AutoBackup
                 DBcmd.CommandText = "update backups set lastbackup = ? " & _
                         " where backupname = ?"
                 DBcmd.Parameters.Clear()
-                DBcmd.Parameters.AddWithValue("@lastbackup", CStr(CDate(Backup_Date(CLB_Backup.CheckedIndices(i)))))
+                DBcmd.Parameters.AddWithValue("@lastbackup", CStr(Backup_Date(CLB_Backup.CheckedIndices(i))))
                 DBcmd.Parameters.AddWithValue("@backupname", If(Backup_Name(CLB_Backup.CheckedIndices(i)), "").Replace("'", "##39##"))
                 update = DBcmd.ExecuteNonQuery
                 DBcmd.Parameters.Clear()
