@@ -64,8 +64,8 @@ Partial Public Class AutoBackup
 
         Try
             'Prüfung auf gültiges Datum der Letzten Suche
-            Dim DateCheckk As Date
-            DateCheckk = CType(Last_Auto_Update, DateTime)
+            Dim DateCheck As Date
+            DateCheck = CType(Last_Auto_Update, DateTime)
         Catch
             Last_Auto_Update = "01.01.2010"
         End Try
@@ -396,9 +396,7 @@ Partial Public Class AutoBackup
         Try
             If (CB_auto_update.Checked = True And UpdateDone = False) Or UpdateManual = True Then
                 Dim Tagesdifferenz As Long
-                Dim Now_Today As Date
-                Now_Today = Date.Today
-                Tagesdifferenz = DateDiff("d", CType(Last_Auto_Update, DateTime), Now_Today)
+                Tagesdifferenz = DateDiff("d", CType(Last_Auto_Update, DateTime), Date.Today)
                 If Tagesdifferenz >= 30 Or UpdateManual = True Then
                     If Func_DateiDownload(Datenbankpath, "version.txt", WebURL, "version.txt", 5) Then
                         Dim WebVersion As String
@@ -465,20 +463,20 @@ Partial Public Class AutoBackup
             End If
 
             Dim BatFile As System.IO.StreamWriter    'Update.bat
-            Dim Pfad_1 As String
-            Pfad_1 = Datenbankpath.Remove(3, Datenbankpath.Length - 3)
-            Dim Pfad_2 As String
-            Pfad_2 = Datenbankpath.Remove(0, 3)
-            BatFile = New System.IO.StreamWriter(Pfad_1 & Pfad_2 & "update.bat", False)
+            Dim Laufwerk As String
+            Laufwerk = Datenbankpath.Remove(3, Datenbankpath.Length - 3)
+            Dim Ordnerpfad As String
+            Ordnerpfad = Datenbankpath.Remove(0, 3)
+            BatFile = New System.IO.StreamWriter(Laufwerk & Ordnerpfad & "update.bat", False)
             BatFile.WriteLine("@echo off")
             BatFile.WriteLine("echo starte Update bitte warten...")
             BatFile.WriteLine("ping localhost -n 5 >nul")
-            BatFile.WriteLine("ren " & Pfad_1 & """" & Pfad_2 & """" & "AutoBackup.exe Update.done")
-            BatFile.WriteLine("ren " & Pfad_1 & """" & Pfad_2 & """" & "AutoBackup-update.exe AutoBackup.exe")
-            BatFile.WriteLine("start " & Pfad_1 & """" & Pfad_2 & """" & "AutoBackup.exe")
-            BatFile.WriteLine("del " & Pfad_1 & """" & Pfad_2 & """" & "update.bat")
+            BatFile.WriteLine("ren " & Laufwerk & """" & Ordnerpfad & """" & "AutoBackup.exe Update.done")
+            BatFile.WriteLine("ren " & Laufwerk & """" & Ordnerpfad & """" & "AutoBackup-update.exe AutoBackup.exe")
+            BatFile.WriteLine("start " & Laufwerk & """" & Ordnerpfad & """" & "AutoBackup.exe")
+            BatFile.WriteLine("del " & Laufwerk & """" & Ordnerpfad & """" & "update.bat")
             BatFile.Close()
-            Shell(Pfad_1 & Pfad_2 & "update.bat", AppWinStyle.MinimizedFocus)
+            Shell(Laufwerk & Ordnerpfad & "update.bat", AppWinStyle.MinimizedFocus)
 
             Close()
 

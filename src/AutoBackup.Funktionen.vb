@@ -107,7 +107,7 @@ Partial Public Class AutoBackup
                 "', lastbackup = '" & CDate(TB_backup_last_backup.Text) & _
                 "', Days = " & Val(TB_backup_days.Text) & _
                 " where backupname = '" & Backup_Name(CLB_Backup.SelectedIndex).ToString.Replace("'", "##39##") & "'"
-            Dim rowsaffected As Integer = DBcmd.ExecuteNonQuery()
+            DBcmd.ExecuteNonQuery()
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -142,7 +142,7 @@ Partial Public Class AutoBackup
                 "', '" & CDate("01.01.2010") & _
                 "', " & Val(TB_backup_days.Text) & _
                 ")"
-            Dim rowsaffected As Integer = DBcmd.ExecuteNonQuery()
+            DBcmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -168,7 +168,7 @@ Partial Public Class AutoBackup
 
             DBcmd.CommandText = "delete from backups where backupname = '" & _
                 Backup_Name(CLB_Backup.SelectedIndex).Replace("'"c, "##39##") & "'"
-            Dim rowsaffected As Integer = DBcmd.ExecuteNonQuery()
+            DBcmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -462,7 +462,6 @@ Partial Public Class AutoBackup
         'Get current program name
         Dim ProgInfo As New IO.FileInfo(TB_prog_name.Text)
 
-        Dim rowsaffected As Integer
         Try
             con.Open()
             ' The file name and the full path are both stored, and the name is the key used for
@@ -470,7 +469,7 @@ Partial Public Class AutoBackup
             DBcmd.CommandText = "insert into programs (programname, programdir) values ('" & _
                 ProgInfo.Name.Replace("'", "##39##") & "', '" & TB_prog_name.Text.Replace("'", "##39##") & _
                 "')"
-            rowsaffected = DBcmd.ExecuteNonQuery()
+            DBcmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -493,7 +492,6 @@ Partial Public Class AutoBackup
             Exit Sub
         End If
 
-        Dim rowsaffected As Integer
         Try
             con.Open()
 
@@ -501,7 +499,7 @@ Partial Public Class AutoBackup
             ' different folders are deleted together.
             DBcmd.CommandText = "delete from programs where programname = '" & _
                 Programme_Name(LB_prog.SelectedIndex).Replace("'"c, "##39##") & "'"
-            rowsaffected = DBcmd.ExecuteNonQuery()
+            DBcmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

@@ -9,14 +9,13 @@ Partial Public Class AutoBackup
         Try
             con.Open()
 
-            Dim update As Integer
             For i = 0 To CLB_Backup.CheckedItems.Count - 1
                 DBcmd.CommandText = "update backups set lastbackup = ? " & _
                         " where backupname = ?"
                 DBcmd.Parameters.Clear()
                 DBcmd.Parameters.AddWithValue("@lastbackup", CStr(Backup_Date(CLB_Backup.CheckedIndices(i))))
                 DBcmd.Parameters.AddWithValue("@backupname", If(Backup_Name(CLB_Backup.CheckedIndices(i)), "").Replace("'", "##39##"))
-                update = DBcmd.ExecuteNonQuery
+                DBcmd.ExecuteNonQuery()
                 DBcmd.Parameters.Clear()
             Next
         Catch ex As Exception
