@@ -346,7 +346,7 @@ Partial Public Class AutoBackup
                ' An empty or missing last-backup date is replaced by a fixed old date, so CDate
                ' succeeds and the next backup comes out as today.
                If TB_backup_last_backup.Text = Nothing Then
-                  TB_backup_last_backup.Text = ("01.01.2000")
+                  TB_backup_last_backup.Text = AltesBackupDatum
                End If
 
                Dim Datumsvergleich As Date = CDate(TB_backup_last_backup.Text)
@@ -500,8 +500,8 @@ Partial Public Class AutoBackup
 
          Backup_Name.Add(reader("backupname").ToString.Replace("##39##", "'"))
          Backup_Dir.Add(reader("backupdir").ToString.Replace("##39##", "'"))
-         ' A missing last-backup date counts as the same old date that picking the entry shows.
-         Backup_Date.Add(If(IsDBNull(reader("lastbackup")), CDate("01.01.2000"), reader("lastbackup")))
+         ' A missing last-backup date counts as AltesBackupDatum, as when picking the entry.
+         Backup_Date.Add(If(IsDBNull(reader("lastbackup")), CDate(AltesBackupDatum), reader("lastbackup")))
          Backup_Day.Add(reader("days"))
       Loop
 

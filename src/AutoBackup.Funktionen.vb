@@ -84,14 +84,14 @@ Partial Public Class AutoBackup
             Exit Sub
         End If
 
-        ' The interval is raised to at least 1 day, an empty last-backup date becomes the fixed old
-        ' date that picking the entry shows, and a future one is cut back to today before saving.
+        ' The interval is raised to at least 1 day, an empty last-backup date becomes
+        ' AltesBackupDatum, and a future one is cut back to today before saving.
         If Val(TB_backup_days.Text) < 1 Then
             TB_backup_days.Text = 1
         End If
 
         If TB_backup_last_backup.Text = Nothing Then
-            TB_backup_last_backup.Text = ("01.01.2000")
+            TB_backup_last_backup.Text = AltesBackupDatum
         ElseIf CDate(TB_backup_last_backup.Text) > DateTime.Now.Date Then
             TB_backup_last_backup.Text = DateTime.Now.Date
         End If
